@@ -190,7 +190,7 @@ Public Class artclasscompon
 
             Else
                 Select Case widthandcolormode
-                    Case spraymodes.constwidmode, spraymodes.mconstwidmode
+                    Case spraymodes.Spotsremoval, spraymodes.Custom, spraymodes.constwidmode, spraymodes.mconstwidmode
                         cc = widthstart
                     Case spraymodes.Arrow1mode, spraymodes.marrow1mode
                         cc = widthend + CInt(etenni9 * (Math.Sin(Math.PI * i / (2 * bpointslength))))
@@ -367,7 +367,7 @@ Public Class artclasscompon
         For n = 0 To unbl - 1
             wid = widthsequence(n)
 
-            x1 = shortlines(n).X : y1 = shortlines(n).Y
+            x1 = shortlines(n + 1).X : y1 = shortlines(n + 1).Y
             ' A negative transparentcolor turns skipping off. A skipped step moves the pen without
             ' drawing, which leaves a gap.
             If (transparentcolor < 0) Or (transparentcolor <> colorsequence(n)) Then
