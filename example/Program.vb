@@ -39,10 +39,11 @@ Module Program
         Console.WriteLine("steps: " & shortlines.Length)
         Console.WriteLine("colors: " & String.Join(" ", Array.ConvertAll(colors, AddressOf hex)))
         Console.WriteLine("widths: " & String.Join(" ", widths))
-        Dim size As Integer = Math.Max(CInt(a(1)), CInt(a(2))) + 1
+        Dim size As Integer = 0
         For Each p As Point In points
-            size = Math.Max(size, Math.Max(p.X, p.Y) + Math.Max(CInt(a(1)), CInt(a(2))) + 1)
+            size = Math.Max(size, Math.Max(p.X, p.Y))
         Next
+        size += Math.Max(CInt(a(1)), CInt(a(2))) + 1
         Using bmp As New Bitmap(size, size)
             Using gr As Graphics = Graphics.FromImage(bmp)
                 gr.Clear(Color.White)
