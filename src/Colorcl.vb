@@ -483,9 +483,8 @@ Friend Class colorcl
 	End Sub
 	
 	Public Sub savecolorsset()
-		' Assigns the array reference, so the saved set and colors share one array until colors is
-		' reallocated by ReDim.
-		savecolors = colors
+		' Takes a copy, so later in-place edits of colors leave the saved set as it was.
+		savecolors = colors.Clone()
 	End Sub
 	
 	''' <summary>

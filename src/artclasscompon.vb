@@ -181,8 +181,8 @@ Public Class artclasscompon
                         cc = widthend + CInt(etenni9 * (Math.Sin(16 * Math.PI * i / (bpointslength))))
 
                 End Select
-                ' Arrow2mode profiles are stored back to front.
-                If widthandcolormode = spraymodes.Arrow2mode Then
+                ' Arrow2mode and marrow2mode profiles are stored back to front.
+                If widthandcolormode = spraymodes.Arrow2mode Or widthandcolormode = spraymodes.marrow2mode Then
                     widthsequence(bpointslength - i) = CInt(cc)
                 Else
                     widthsequence(i) = CInt(cc)
@@ -199,24 +199,24 @@ Public Class artclasscompon
                     Case spraymodes.Arrow3mode, spraymodes.mArrow3mode
                         cc = widthend + CInt(etenni9 * (1 - Math.Sin(Math.PI * i / (2 * bpointslength))))
                     Case spraymodes.Leafmode, spraymodes.mLeafmode
-                        cc = widthstart + CInt(widthend * (Math.Sin(Math.PI * i / (bpointslength))))
+                        cc = widthstart + CInt((widthend - widthstart) * (Math.Sin(Math.PI * i / (bpointslength))))
                     Case spraymodes.Bulgingendsmode, spraymodes.mBulgingendsmode
-                        cc = widthstart + CInt(widthend * (1 - Math.Sin(Math.PI * i / (bpointslength))))
+                        cc = widthstart + CInt((widthend - widthstart) * (1 - Math.Sin(Math.PI * i / (bpointslength))))
                     Case spraymodes.Bulb2mode, spraymodes.mbulb2mode
-                        cc = widthstart + CInt(widthend * (Math.Sin(2 * Math.PI * i / (bpointslength))))
+                        cc = widthstart + CInt((widthend - widthstart) * (Math.Sin(2 * Math.PI * i / (bpointslength))))
 
                     Case spraymodes.Bulb4mode, spraymodes.mbulb4mode
-                        cc = widthstart + CInt(widthend * (Math.Sin(4 * Math.PI * i / (bpointslength))))
+                        cc = widthstart + CInt((widthend - widthstart) * (Math.Sin(4 * Math.PI * i / (bpointslength))))
 
                     Case spraymodes.Bulb8mode, spraymodes.mbulb8mode
-                        cc = widthstart + CInt(widthend * (Math.Sin(8 * Math.PI * i / (bpointslength))))
+                        cc = widthstart + CInt((widthend - widthstart) * (Math.Sin(8 * Math.PI * i / (bpointslength))))
 
                     Case spraymodes.Bulb16mode, spraymodes.mbulb16mode
-                        cc = widthstart + CInt(widthend * (Math.Sin(16 * Math.PI * i / (bpointslength))))
+                        cc = widthstart + CInt((widthend - widthstart) * (Math.Sin(16 * Math.PI * i / (bpointslength))))
 
                 End Select
-                ' Only Arrow1mode and Arrow2mode are stored front to back in this branch.
-                If widthandcolormode = spraymodes.Arrow1mode Or widthandcolormode = spraymodes.Arrow2mode Then
+                ' Only the Arrow1 and Arrow2 modes are stored front to back in this branch.
+                If widthandcolormode = spraymodes.Arrow1mode Or widthandcolormode = spraymodes.Arrow2mode Or widthandcolormode = spraymodes.marrow1mode Or widthandcolormode = spraymodes.marrow2mode Then
                     widthsequence(i) = CInt(cc)
                 Else
                     widthsequence(bpointslength - i) = CInt(cc)

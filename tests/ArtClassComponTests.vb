@@ -57,10 +57,18 @@ Public Class ArtClassComponTests
             stroke(mode, 2, 10, 100, colors, widths)
             Assert.All(widths, Sub(w) Assert.Equal(2, w))
         Next
-        stroke(12, 10, 2, 100, colors, widths)
-        Assert.Equal({10, 9, 8, 8, 7, 6, 5, 4, 4, 3, 2}, widths)
-        stroke(12, 2, 10, 100, colors, widths)
-        Assert.Equal({2, 3, 4, 4, 5, 6, 7, 8, 8, 9, 10}, widths)
+        ' The palette modes keep the widths of their plain modes.
+        For Each mode As Integer In {2, 12}
+            stroke(mode, 10, 2, 100, colors, widths)
+            Assert.Equal({2, 3, 4, 4, 5, 6, 7, 8, 8, 9, 10}, widths)
+            stroke(mode, 2, 10, 100, colors, widths)
+            Assert.Equal({10, 9, 8, 8, 7, 6, 5, 4, 4, 3, 2}, widths)
+        Next
+        stroke(11, 2, 10, 100, colors, widths)
+        Assert.Equal({10, 9, 8, 6, 5, 4, 4, 3, 2, 2, 2}, widths)
+        ' Leaf from the narrower to the wider width: the middle reaches widthend and no further.
+        stroke(4, 2, 10, 100, colors, widths)
+        Assert.Equal({2, 4, 7, 8, 10, 10, 10, 8, 7, 4, 2}, widths)
     End Sub
 
     <Fact>
