@@ -37,7 +37,7 @@ Friend Class colorcl
 		Dim i As Long
 		Dim coll(0) As Integer
 		
-		If N > maxamountofcolors Then N = 90000
+		If N > maxamountofcolors Then N = maxamountofcolors
 		
 		ReDim coll(0)
 		If direct < 1 Then
@@ -190,9 +190,9 @@ Friend Class colorcl
 	''' Splits a packed color into the r, G and b fields.
 	''' </summary>
 	Private Sub NumberStrCol(ByVal diacol As Integer)
-		r = diacol And &HFF
-		G = (diacol And &HFF00) \ &H100
-		b = (diacol And &HFF0000) \ &H10000
+		r = diacol And RMask
+		G = (diacol And GMask) \ &H100
+		b = (diacol And BMask) \ &H10000
 	End Sub
 	
 	''' <summary>
@@ -568,9 +568,9 @@ Friend Class colorcl
 				bl = 0
 				For j = si To ei
 					o = colors(j - 1)
-					r = r + (o And &HFF)
-					gr = gr + (o And &HFF00) \ &H100
-					bl = bl + (o And &HFF0000) \ &H10000
+					r = r + (o And RMask)
+					gr = gr + (o And GMask) \ &H100
+					bl = bl + (o And BMask) \ &H10000
 				Next j
 				red = r / ns
 				g = gr / ns
@@ -586,9 +586,9 @@ Friend Class colorcl
 			bl = 0
 			For j = si To ei
 				o = colors(j - 1)
-				r = r + (o And &HFF)
-				gr = gr + (o And &HFF00) \ &H100
-				bl = bl + (o And &HFF0000) \ &H10000
+				r = r + (o And RMask)
+				gr = gr + (o And GMask) \ &H100
+				bl = bl + (o And BMask) \ &H10000
 			Next j
 			red = r / ns
 			g = gr / ns
@@ -664,10 +664,10 @@ Friend Class colorcl
 				bl = 0
 				For j = si To ei
 					o = colors(j - 1)
-					k = o And &HFF
+					k = o And RMask
 					r = r + k
-					gr = gr + (o And &HFF00) \ &H100
-					bl = bl + (o And &HFF0000) \ &H10000
+					gr = gr + (o And GMask) \ &H100
+					bl = bl + (o And BMask) \ &H10000
 				Next j
 				red = r / ns
 				g = gr / ns
@@ -683,10 +683,10 @@ Friend Class colorcl
 			bl = 0
 			For j = si To ei
 				o = colors(j - 1)
-				k = o And &HFF
+				k = o And RMask
 				r = r + k
-				gr = gr + (o And &HFF00) \ &H100
-				bl = bl + (o And &HFF0000) \ &H10000
+				gr = gr + (o And GMask) \ &H100
+				bl = bl + (o And BMask) \ &H10000
 			Next j
 			red = r / ns
 			g = gr / ns
@@ -735,13 +735,13 @@ Friend Class colorcl
 		' Adjacent indexes leave no gap to fill.
 		If ai2 - ai1 < 2 Then Exit Sub
 		ip1 = colors(i)
-		rd1 = ip1 And &HFF
-		gd1 = (ip1 And &HFF00) \ &H100
-		bd1 = (ip1 And &HFF0000) \ &H10000
+		rd1 = ip1 And RMask
+		gd1 = (ip1 And GMask) \ &H100
+		bd1 = (ip1 And BMask) \ &H10000
 		ip2 = colors(i + 1)
-		rd2 = ip2 And &HFF
-		gd2 = (ip2 And &HFF00) \ &H100
-		bd2 = (ip2 And &HFF0000) \ &H10000
+		rd2 = ip2 And RMask
+		gd2 = (ip2 And GMask) \ &H100
+		bd2 = (ip2 And BMask) \ &H10000
 		rs = (rd2 - rd1) / (ai2 - ai1)
 		gs = (gd2 - gd1) / (ai2 - ai1)
 		bs = (bd2 - bd1) / (ai2 - ai1)
@@ -902,9 +902,9 @@ Friend Class colorcl
 	Public Sub RGBtoHLS1(ByVal pix As Integer, ByRef h As Single, ByRef s As Single, ByRef l As Single)
 		' tone, saturation, Luminance
 		Dim r, G, b As Integer
-		r = pix And &HFF
-		G = (pix And &HFF00) \ &H100
-		b = (pix And &HFF0000) \ &H10000
+		r = pix And RMask
+		G = (pix And GMask) \ &H100
+		b = (pix And BMask) \ &H10000
 		Call RGBToHLS(r, G, b, h, s, l)
 	End Sub
 End Class
