@@ -632,7 +632,7 @@ Friend Class colorcl
 		ReDim reco(amountbrpoints - 1)
 		Dim si, ei, cs As Integer
 		Dim ns As Single
-		Dim i, k As Integer
+		Dim i As Integer
 		Dim j As Integer
 		Dim r, g, b As Integer
 		Dim o As Integer
@@ -664,8 +664,7 @@ Friend Class colorcl
 				bl = 0
 				For j = si To ei
 					o = colors(j - 1)
-					k = o And RMask
-					r = r + k
+					r = r + (o And RMask)
 					gr = gr + (o And GMask) \ &H100
 					bl = bl + (o And BMask) \ &H10000
 				Next j
@@ -683,8 +682,7 @@ Friend Class colorcl
 			bl = 0
 			For j = si To ei
 				o = colors(j - 1)
-				k = o And RMask
-				r = r + k
+				r = r + (o And RMask)
 				gr = gr + (o And GMask) \ &H100
 				bl = bl + (o And BMask) \ &H10000
 			Next j
