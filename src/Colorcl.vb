@@ -196,45 +196,42 @@ Friend Class colorcl
 	End Sub
 	
 	''' <summary>
-	''' Fills positions Fcolor to scolor (1-based, either order) with a ramp from lbl13 to lbl14,
-	''' and Flag picks the curve. The palette grows when the end lies past it, up to the limit.
+	''' Fills positions fpoint to spoint (1-based, either order) with a ramp from firstcolor to
+	''' secondcolor, and Flag picks the curve. The palette grows when the end lies past it, up to the
+	''' limit.
 	''' </summary>
-	Public Sub colorgrad(ByVal lbl13 As Integer, ByVal lbl14 As Integer, ByVal Flag As Integer, ByVal Fcolor As Integer, ByVal scolor As Integer)
+	Public Sub colorgrad(ByVal firstcolor As Integer, ByVal secondcolor As Integer, ByVal Flag As Integer, ByVal fpoint As Integer, ByVal spoint As Integer)
 		' parameters of function
 		Dim color As Integer
-		Dim dlin As Double
-		Dim e As Single
-		Dim f1, f2 As Single
+		Dim l1 As Single
+		Dim h1, s1 As Single
 		Dim i As Integer
 		Dim Index, Ins As Integer
-		Dim k As Single
+		Dim h2 As Single
 		Dim pgr, pm As Integer
 		Dim pi As Double
-		Dim dh, dl As Single
-		Dim konst As Double
-		dlin = 2.718282 ' length of a logarithmic  spiral
-		konst = 255 / dlin ' constant application
+		Dim s2, l2 As Single
 		pi = 3.1416
-		If Fcolor < 1 Or scolor < 1 Then Exit Sub
-		If Fcolor <= scolor Then
-			Ins = Fcolor - 1
-			Index = scolor - 1
+		If fpoint < 1 Or spoint < 1 Then Exit Sub
+		If fpoint <= spoint Then
+			Ins = fpoint - 1
+			Index = spoint - 1
 		Else
-			Index = Fcolor - 1
-			Ins = scolor - 1
+			Index = fpoint - 1
+			Ins = spoint - 1
 		End If
 		If Ins > UBound(colors) Then Ins = UBound(colors) + 1
 		If Index > maxamountofcolors Then Index = maxamountofcolors
 		If Index > UBound(colors) Then
 			ReDim Preserve colors(Index)
 		End If
-		Call NumberStrCol(lbl13)
+		Call NumberStrCol(firstcolor)
 		' NumberStrCol overwrites the fields, so the first color is copied out before the second
 		' is split.
 		R1 = r
 		G1 = G
 		B1 = b
-		Call NumberStrCol(lbl14)
+		Call NumberStrCol(secondcolor)
 		pgr = Index - Ins
 		' Equal positions leave nothing to ramp.
 		If pgr <= 0 Then Exit Sub
@@ -273,15 +270,15 @@ Friend Class colorcl
 		ElseIf Flag = 3 Then 
 			' Transformation HLS
 			Call RGBToHLS(R1, G1, B1, h, s, l)
-			f1 = h
-			f2 = s
-			e = l
+			h1 = h
+			s1 = s
+			l1 = l
 			Call RGBToHLS(r, G, b, h, s, l)
 			For i = 0 To pgr
-				k = (h - f1) * i / pgr + f1
-				dh = (s - f2) * i / pgr + f2
-				dl = (l - e) * i / pgr + e
-				Call HLSToRGB(k, dh, dl, R2, G2, B2)
+				h2 = (h - h1) * i / pgr + h1
+				s2 = (s - s1) * i / pgr + s1
+				l2 = (l - l1) * i / pgr + l1
+				Call HLSToRGB(h2, s2, l2, R2, G2, B2)
 				color = RGB(R2, G2, B2)
 				colors(i + Ins) = color
 			Next 

@@ -40,21 +40,21 @@ Public Class Fcolor
 
 	' Apply
 	Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
-		Dim first, second, flag, lbl13, lbl14 As Integer
+		Dim first, second, flag, firstcolor, secondcolor As Integer
 		first = NumericUpDown1.Value
 		second = NumericUpDown2.Value
 		flag = NumericUpDown3.Value
-		lbl13 = ColorTranslator.ToWin32(Label13.BackColor)
-		lbl14 = ColorTranslator.ToWin32(Label14.BackColor)
+		firstcolor = ColorTranslator.ToWin32(Label13.BackColor)
+		secondcolor = ColorTranslator.ToWin32(Label14.BackColor)
 		With decl.colobj
 			Select Case operations(ComboBox1.SelectedIndex)
 				Case decl.redimcolor8 : .redimcolor8()
 				Case decl.redimcolor16 : .redimcolor16()
 				Case decl.redimcolor35 : .redimcolor35()
-				Case decl.redimcolor1 : .redimcolor1(lbl13)
+				Case decl.redimcolor1 : .redimcolor1(firstcolor)
 				Case decl.redimcolors : .redimcolors(first, flag)
-				Case decl.adddelcolors : .adddelcolors(lbl13, first, flag)
-				Case decl.colorgrad : .colorgrad(lbl13, lbl14, flag, first, second)
+				Case decl.adddelcolors : .adddelcolors(firstcolor, first, flag)
+				Case decl.colorgrad : .colorgrad(firstcolor, secondcolor, flag, first, second)
 				Case decl.savecolorsset : .savecolorsset()
 				Case decl.addsavedcolorsset : .addsavedcolorsset()
 				Case decl.sumsavedcolorsset : .sumsavedcolorsset()
