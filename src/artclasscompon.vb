@@ -47,7 +47,7 @@ Public Class artclasscompon
         Dim cc As Double
         Dim g As Integer
         Dim k As Integer
-        Dim etenni9 As Double
+        Dim widthdifference As Double
         Dim vkrasnoi9 As Double
         Dim deltakrasnoi9 As Double
         Dim vzeleni9 As Double
@@ -88,21 +88,21 @@ Public Class artclasscompon
         End Select
 
         If g = 0 Then
-            cc = colorstart.R : etenni9 = colorend.R
-            deltakrasnoi9 = etenni9 - cc
-            zeleni = deltakrasnoi9 / bpointslength
-            cc = colorstart.G : vkrasnoi9 = colorend.G
-            deltazeleni9 = vkrasnoi9 - cc
-            krasnyi = deltazeleni9 / bpointslength
-            cc = colorstart.B : vzeleni9 = colorend.B
-            deltagolubioi9 = vzeleni9 - cc
+            cc = colorstart.R : vkrasnoi9 = colorend.R
+            deltakrasnoi9 = vkrasnoi9 - cc
+            krasnyi = deltakrasnoi9 / bpointslength
+            cc = colorstart.G : vzeleni9 = colorend.G
+            deltazeleni9 = vzeleni9 - cc
+            zeleni = deltazeleni9 / bpointslength
+            cc = colorstart.B : vgolubioi9 = colorend.B
+            deltagolubioi9 = vgolubioi9 - cc
             goluboi = deltagolubioi9 / bpointslength
 
             Select Case widthandcolormode
                 Case spraymodes.constwidmode, spraymodes.Arrow1mode, spraymodes.Arrow2mode, spraymodes.Arrow3mode, spraymodes.Bulb2mode, spraymodes.Bulb8mode, spraymodes.Bulb16mode
                     For i = 0 To bpointslength
-                        k = CInt(colorstart.R + i * zeleni)
-                        p = CInt(colorstart.G + i * krasnyi)
+                        k = CInt(colorstart.R + i * krasnyi)
+                        p = CInt(colorstart.G + i * zeleni)
                         j = CInt(colorstart.B + i * goluboi)
                         colorsequenceafter(i) = RGB(k, p, j)
                     Next
@@ -116,10 +116,10 @@ Public Class artclasscompon
                         amountbrpointsused = bpointslength \ 2
                     End If
                     For i = 0 To amountbrpointsused
-                        k = CInt(colorstart.R + 2 * i * zeleni)
+                        k = CInt(colorstart.R + 2 * i * krasnyi)
                         If (k < 0) Then k = 0
                         If (k > 255) Then k = 255
-                        p = CInt(colorstart.G + 2 * i * krasnyi)
+                        p = CInt(colorstart.G + 2 * i * zeleni)
                         If (p < 0) Then p = 0
                         If (p > 255) Then p = 255
                         j = CInt(colorstart.B + 2 * i * goluboi)
@@ -149,8 +149,8 @@ Public Class artclasscompon
             Next
         End If
 
-        ' etenni9 is reused here as the width difference, and it is negative in the Else branch.
-        etenni9 = widthstart - widthend
+        ' The width difference is negative in the Else branch.
+        widthdifference = widthstart - widthend
         For i = 0 To bpointslength
             If widthstart >= widthend Then
                 Select Case widthandcolormode
@@ -159,26 +159,26 @@ Public Class artclasscompon
                     Case spraymodes.Arrow1mode, spraymodes.marrow1mode
                         ' At i = 0 this gives widthstart and at the last step widthend, since
                         ' sin(pi/2) = 1.
-                        cc = widthend + CInt(etenni9 * (1 - Math.Sin(Math.PI * i / (2 * bpointslength))))
+                        cc = widthend + CInt(widthdifference * (1 - Math.Sin(Math.PI * i / (2 * bpointslength))))
                     Case spraymodes.Arrow2mode, spraymodes.marrow2mode
-                        cc = CInt(widthstart - i * etenni9 / bpointslength)
+                        cc = CInt(widthstart - i * widthdifference / bpointslength)
                     Case spraymodes.Arrow3mode, spraymodes.mArrow3mode
-                        cc = widthend + CInt(etenni9 * (Math.Sin(Math.PI * i / (2 * bpointslength))))
+                        cc = widthend + CInt(widthdifference * (Math.Sin(Math.PI * i / (2 * bpointslength))))
                     Case spraymodes.Leafmode, spraymodes.mLeafmode
-                        cc = widthend + CInt(etenni9 * (Math.Sin(Math.PI * i / (bpointslength))))
+                        cc = widthend + CInt(widthdifference * (Math.Sin(Math.PI * i / (bpointslength))))
                     Case spraymodes.Bulgingendsmode, spraymodes.mBulgingendsmode
-                        cc = widthend + CInt(etenni9 * (1 - Math.Sin(Math.PI * i / (bpointslength))))
+                        cc = widthend + CInt(widthdifference * (1 - Math.Sin(Math.PI * i / (bpointslength))))
                     Case spraymodes.Bulb2mode, spraymodes.mbulb2mode
                         ' Sine goes negative on these profiles, so widths can fall below widthend.
-                        cc = widthend + CInt(etenni9 * (Math.Sin(2 * Math.PI * i / (bpointslength))))
+                        cc = widthend + CInt(widthdifference * (Math.Sin(2 * Math.PI * i / (bpointslength))))
                     Case spraymodes.Bulb4mode, spraymodes.mbulb4mode
-                        cc = widthend + CInt(etenni9 * (Math.Sin(4 * Math.PI * i / (bpointslength))))
+                        cc = widthend + CInt(widthdifference * (Math.Sin(4 * Math.PI * i / (bpointslength))))
 
                     Case spraymodes.Bulb8mode, spraymodes.mbulb8mode
-                        cc = widthend + CInt(etenni9 * (Math.Sin(8 * Math.PI * i / (bpointslength))))
+                        cc = widthend + CInt(widthdifference * (Math.Sin(8 * Math.PI * i / (bpointslength))))
 
                     Case spraymodes.Bulb16mode, spraymodes.mbulb16mode
-                        cc = widthend + CInt(etenni9 * (Math.Sin(16 * Math.PI * i / (bpointslength))))
+                        cc = widthend + CInt(widthdifference * (Math.Sin(16 * Math.PI * i / (bpointslength))))
 
                 End Select
                 ' Arrow2mode and marrow2mode profiles are stored back to front.
@@ -193,11 +193,11 @@ Public Class artclasscompon
                     Case spraymodes.Spotsremoval, spraymodes.Custom, spraymodes.constwidmode, spraymodes.mconstwidmode
                         cc = widthstart
                     Case spraymodes.Arrow1mode, spraymodes.marrow1mode
-                        cc = widthend + CInt(etenni9 * (Math.Sin(Math.PI * i / (2 * bpointslength))))
+                        cc = widthend + CInt(widthdifference * (Math.Sin(Math.PI * i / (2 * bpointslength))))
                     Case spraymodes.Arrow2mode, spraymodes.marrow2mode
-                        cc = CInt(widthend + i * etenni9 / bpointslength)
+                        cc = CInt(widthend + i * widthdifference / bpointslength)
                     Case spraymodes.Arrow3mode, spraymodes.mArrow3mode
-                        cc = widthend + CInt(etenni9 * (1 - Math.Sin(Math.PI * i / (2 * bpointslength))))
+                        cc = widthend + CInt(widthdifference * (1 - Math.Sin(Math.PI * i / (2 * bpointslength))))
                     Case spraymodes.Leafmode, spraymodes.mLeafmode
                         cc = widthstart + CInt((widthend - widthstart) * (Math.Sin(Math.PI * i / (bpointslength))))
                     Case spraymodes.Bulgingendsmode, spraymodes.mBulgingendsmode
