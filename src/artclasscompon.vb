@@ -311,27 +311,27 @@ Public Class artclasscompon
             For counter4 = 1 To amountbrpoints - 1
                 pointsnumber = f * counter4
                 ll = pointsnumber - counter3 + 1
-                fsum = 0 : scounter = 0 : zsum = 0
+                fsum = 0 : ssum = 0 : zsum = 0
                 For counter2 = counter3 To pointsnumber
                     sti = colors(counter2 - 1)
-                    fsum = fsum + CShort(sti And 255)
-                    scounter = scounter + (sti And 65280) \ 256
+                    fsum = fsum + (sti And 255)
+                    ssum = ssum + (sti And 65280) \ 256
                     zsum = zsum + (sti And 16711680) \ 65536
                 Next
-                kp = CInt(fsum / ll) : sp = CInt(scounter / ll) : zp = CInt(zsum / ll)
+                kp = CInt(fsum / ll) : sp = CInt(ssum / ll) : zp = CInt(zsum / ll)
                 reco(counter4 - 1) = RGB(kp, sp, zp)
                 counter3 = pointsnumber + 1
             Next
             counter3 = pointsnumber + 1 : pointsnumber = maxcolors
             ll = pointsnumber - counter3 + 1
-            fsum = 0 : scounter = 0 : zsum = 0
+            fsum = 0 : ssum = 0 : zsum = 0
             For counter2 = counter3 To pointsnumber
                 sti = colors(counter2 - 1)
-                fsum = fsum + CShort(sti And 255)
-                scounter = scounter + (sti And 65280) \ 256
+                fsum = fsum + (sti And 255)
+                ssum = ssum + (sti And 65280) \ 256
                 zsum = zsum + (sti And 16711680) \ 65536
             Next
-            kp = CInt(fsum / ll) : sp = CInt(scounter / ll) : zp = CInt(zsum / ll)
+            kp = CInt(fsum / ll) : sp = CInt(ssum / ll) : zp = CInt(zsum / ll)
             reco(amountbrpoints - 1) = RGB(kp, sp, zp)
         Else
             wfil = UBound(colors)
