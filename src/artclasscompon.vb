@@ -346,10 +346,10 @@ Public Class artclasscompon
         Dim x1, y1, color1, rterr, grA1 As Integer
         Dim gr As System.Drawing.Graphics
         Dim hDCt As IntPtr
-        Dim n, wid, gr1 As Integer
+        Dim n, wid, oldobject As Integer
         Dim unbl, unwid, k As Integer
         Dim hpen As Integer
-        Dim wi As Integer = 0
+        Dim penstyle As Integer = 0
         unbl = UBound(shortlines)
         unwid = UBound(widthsequence)
         wid = widthsequence(unwid)
@@ -372,12 +372,12 @@ Public Class artclasscompon
             ' drawing, which leaves a gap.
             If (transparentcolor < 0) Or (transparentcolor <> colorsequence(n)) Then
                 color1 = colorsequence(n)
-                hpen = CreatePen(wi, wid, color1)
-                gr1 = SelectObject(hDCt.ToInt32, hpen)
+                hpen = CreatePen(penstyle, wid, color1)
+                oldobject = SelectObject(hDCt.ToInt32, hpen)
                 rterr = LineTo(hDCt.ToInt32, x1, y1)
                 ' The old object is restored before DeleteObject because a GDI pen should not be
                 ' deleted while it is selected into the DC.
-                hpen = SelectObject(hDCt.ToInt32, gr1)
+                hpen = SelectObject(hDCt.ToInt32, oldobject)
                 rterr = DeleteObject(hpen)
             Else
                 rterr = MoveToEx(hDCt.ToInt32, x1, y1, IntPtr.Zero)
