@@ -1,7 +1,7 @@
 Imports System.IO
 
-' Jobs 1 to 4 through artclasscompon, as a paint program calls it. The shared palette is shared
-' with FcolorTests, so the runner goes with -parallel none.
+' artclasscompon as a paint program calls it. The shared palette is shared with FormTests, so
+' the runner goes with -parallel none.
 Public Class ArtClassComponTests
     Private ReadOnly comp As New artclasscompon
 

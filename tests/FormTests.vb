@@ -1,4 +1,4 @@
-' Jobs 5 and 6: the palette dialog and the about box, shown and driven as a person would.
+' The palette dialog and the about box, shown and driven as a person would.
 Public Class FormTests
     Private ReadOnly comp As New artclasscompon
 
